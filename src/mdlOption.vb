@@ -1697,7 +1697,7 @@ Module mdlOption
 
     Public Function deleteFileTXT(nameFile As String) As Boolean
         Try
-            If File.Exists(nameFile) = False Then
+            If File.Exists(nameFile) Then
                 Dim processes As Process()
                 processes = Process.GetProcessesByName("notepad")
                 For Each p As Process In processes
