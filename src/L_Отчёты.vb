@@ -34,18 +34,15 @@ Module L_Отчёты
                 Dim headers As String() = nameColumns()
                 Dim r As Integer = 6
                 If номерГЛР_безООПТ = "14" Then
-                    ' Объекты обеих таблиц: наименования объекта и породы вместо их кодов.
+                    ' Объекты обеих таблиц, без колонок кодов.
                     For c As Integer = 5 To 14
                         ws.Cells(r, c - 4).Value = headers(c)
                     Next
                     For Each prt As String In {"1", "2"}
                         For Each row As DataRow In frmContracts.ВзятьОбъекты(prt, КодЛесничества).Rows
                             r += 1
-                            Dim values As Object() = {Наименование("Сп_ОбъектЛС_14", "КодОбъектаЛС", row("КодОбъектаЛС")), row("НаименованиеУчЛесничества"),
-                                row("Урочище"), row("Квартал"), row("Выделы"), row("Площадь"), Наименование("Сп_Порода", "КодПороды", row("КодПороды")),
-                                row("Аттестация"), row("Семеношение"), row("Количество")}
-                            For c As Integer = 0 To values.Length - 1
-                                ws.Cells(r, c + 1).Value = values(c)
+                            For c As Integer = 5 To 14
+                                ws.Cells(r, c - 4).Value = row(c)
                             Next
                         Next
                     Next
@@ -73,11 +70,5 @@ Module L_Отчёты
             MsgBox("Ошибка при создании выходного документа: " & vbNewLine & ex.Message, vbExclamation, "Ошибка")
         End Try
     End Sub
-
-    ''' <summary>Наименование из словаря ds по коду.</summary>
-    Private Function Наименование(table As String, codeColumn As String, code As Object) As String
-        Dim rows As DataRow() = ds.Tables(table).Select(codeColumn & " = '" & code.ToString.Replace("'", "''") & "'")
-        Return IIf(rows.Length = 0, "", rows(0)("Наименование").ToString)
-    End Function
 
 End Module

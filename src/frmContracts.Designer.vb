@@ -29,6 +29,7 @@ Partial Class frmContracts
         Me.btn_Сохранить = New System.Windows.Forms.Button()
         Me.btn_Закрыть = New System.Windows.Forms.Button()
         Me.btn_Удалить = New System.Windows.Forms.Button()
+        Me.btn_Добавить = New System.Windows.Forms.Button()
         Me.lbl_Данные = New System.Windows.Forms.Label()
         Me.dgv_Данные = New System.Windows.Forms.DataGridView()
         Me.lbl_Плюс = New System.Windows.Forms.Label()
@@ -40,8 +41,8 @@ Partial Class frmContracts
         '
         'TableLayoutPanel1
         '
-        Me.TableLayoutPanel1.ColumnCount = 9
-        For i As Integer = 0 To 8
+        Me.TableLayoutPanel1.ColumnCount = 10
+        For i As Integer = 0 To 9
             Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.AutoSize))
         Next
         Me.TableLayoutPanel1.Controls.Add(Me.lbl_СубъектРФ, 0, 0)
@@ -51,8 +52,9 @@ Partial Class frmContracts
         Me.TableLayoutPanel1.Controls.Add(Me.lbl_Раздел, 4, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.cmbox_Раздел, 5, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.btn_Сохранить, 6, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.btn_Удалить, 7, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.btn_Закрыть, 8, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.btn_Добавить, 7, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.btn_Удалить, 8, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.btn_Закрыть, 9, 0)
         Me.TableLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Top
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
         Me.TableLayoutPanel1.RowCount = 1
@@ -109,6 +111,13 @@ Partial Class frmContracts
         Me.btn_Сохранить.Name = "btn_Сохранить"
         Me.btn_Сохранить.Text = "Сохранить"
         '
+        'btn_Добавить
+        '
+        Me.btn_Добавить.AutoSize = True
+        Me.btn_Добавить.Name = "btn_Добавить"
+        Me.btn_Добавить.Text = "Добавить строку"
+        Me.btn_Добавить.Visible = False
+        '
         'btn_Удалить
         '
         Me.btn_Удалить.AutoSize = True
@@ -133,6 +142,8 @@ Partial Class frmContracts
         '
         Me.dgv_Данные.AllowUserToAddRows = False
         Me.dgv_Данные.AllowUserToDeleteRows = False
+        Me.dgv_Данные.ColumnHeadersDefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgv_Данные.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgv_Данные.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgv_Данные.Name = "dgv_Данные"
         '
@@ -146,6 +157,8 @@ Partial Class frmContracts
         '
         'dgv_Плюс
         '
+        Me.dgv_Плюс.AllowUserToAddRows = False
+        Me.dgv_Плюс.AllowUserToDeleteRows = False
         Me.dgv_Плюс.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.dgv_Плюс.Name = "dgv_Плюс"
         Me.dgv_Плюс.Size = New System.Drawing.Size(1100, 250)
@@ -183,6 +196,7 @@ Partial Class frmContracts
     Friend WithEvents btn_Сохранить As System.Windows.Forms.Button
     Friend WithEvents btn_Закрыть As System.Windows.Forms.Button
     Friend WithEvents btn_Удалить As System.Windows.Forms.Button
+    Friend WithEvents btn_Добавить As System.Windows.Forms.Button
     Friend WithEvents lbl_Данные As System.Windows.Forms.Label
     Friend WithEvents dgv_Данные As System.Windows.Forms.DataGridView
     Friend WithEvents lbl_Плюс As System.Windows.Forms.Label

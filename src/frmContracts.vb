@@ -99,13 +99,17 @@ Public Class frmContracts
         Return dt
     End Function
 
-    ''' <summary>Объекты формы 14 из Данные_14ГЛР (PRT "1") или Данные_14ГЛР_Плюс (PRT "2").</summary>
+    ''' <summary>
+    ''' Объекты формы 14 из Данные_14ГЛР (PRT "1") или Данные_14ГЛР_Плюс (PRT "2"), в колонках
+    ''' nameColumns() (Объект и Порода — наименования кодов).
+    ''' </summary>
     Public Shared Function ВзятьОбъекты(prt As String, codeLesn As String) As DataTable
         Dim dt As New DataTable("Данные_14ГЛР" & IIf(prt = "1", "", "_Плюс"))
         Using connect As New OleDbConnection(String.Format(strConnBD, strBD))
             connect.Open()
-            Dim cmd As New OleDbCommand("SELECT КодСубъектаРФ, КодЛесничества, КодОбъектаЛС, '" & prt & "' AS PRT, КодПороды, НаименованиеУчЛесничества, Урочище, Квартал, Выделы, Площадь, Аттестация, Семеношение, Количество FROM " & dt.TableName &
-                                        " WHERE КодСубъектаРФ = @КодСубъекта AND (КодЛесничества = @КодЛесничества OR @Все = '*') ORDER BY КодЛесничества, НаименованиеУчЛесничества, Урочище, Квартал, Выделы", connect)
+            Dim cmd As New OleDbCommand("SELECT D.КодСубъектаРФ, D.КодЛесничества, D.КодОбъектаЛС, '" & prt & "' AS PRT, D.КодПороды, O.Наименование AS Объект, D.НаименованиеУчЛесничества, D.Урочище, D.Квартал, D.Выделы, D.Площадь, P.Наименование AS Порода, D.Аттестация, D.Семеношение, D.Количество" &
+                                        " FROM (" & dt.TableName & " AS D LEFT JOIN Сп_ОбъектЛС_14 AS O ON O.КодОбъектаЛС = D.КодОбъектаЛС) LEFT JOIN Сп_Порода AS P ON P.КодПороды = D.КодПороды" &
+                                        " WHERE D.КодСубъектаРФ = @КодСубъекта AND (D.КодЛесничества = @КодЛесничества OR @Все = '*') ORDER BY D.КодЛесничества, D.НаименованиеУчЛесничества, D.Урочище, D.Квартал, D.Выделы", connect)
             cmd.Parameters.AddWithValue("@КодСубъекта", КодСубъекта)
             cmd.Parameters.AddWithValue("@КодЛесничества", codeLesn)
             cmd.Parameters.AddWithValue("@Все", codeLesn)
@@ -142,6 +146,7 @@ Public Class frmContracts
                 lbl_Плюс.Visible = True
                 dgv_Плюс.Visible = True
                 btn_Удалить.Visible = True
+                btn_Добавить.Visible = True
                 НастроитьОбъекты(dgv_Данные)
                 НастроитьОбъекты(dgv_Плюс)
                 ПоказатьОбъекты()
@@ -199,20 +204,20 @@ Public Class frmContracts
     ''' <summary>Сетка объектов формы 14: 15 колонок nameColumns(), выбор из списков.</summary>
     Private Sub НастроитьОбъекты(grid As DataGridView)
         Dim headers As String() = nameColumns()
-        Dim props As String() = {"КодСубъектаРФ", "КодЛесничества", "КодОбъектаЛС", "PRT", "КодПороды", "КодОбъектаЛС", "НаименованиеУчЛесничества",
-                                 "Урочище", "Квартал", "Выделы", "Площадь", "КодПороды", "Аттестация", "Семеношение", "Количество"}
+        Dim props As String() = {"КодСубъектаРФ", "КодЛесничества", "КодОбъектаЛС", "PRT", "КодПороды", "Объект", "НаименованиеУчЛесничества",
+                                 "Урочище", "Квартал", "Выделы", "Площадь", "Порода", "Аттестация", "Семеношение", "Количество"}
         grid.AutoGenerateColumns = False
-        grid.AllowUserToAddRows = True
         grid.Columns.Clear()
         For i As Integer = 0 To props.Length - 1
             Dim col As DataGridViewColumn
             If i = 5 Or i = 6 Or i = 11 Then
                 Dim cmb As New DataGridViewComboBoxColumn With {.DisplayStyle = DataGridViewComboBoxDisplayStyle.DropDownButton}
                 Select Case i
-                    Case 5 : cmb.DataSource = ds.Tables("Сп_ОбъектЛС_14") : cmb.ValueMember = "КодОбъектаЛС" : cmb.DisplayMember = "Наименование"
-                    Case 6 : cmb.DataSource = New DataView(ds.Tables("Словарь_УчЛесничеств")) : cmb.ValueMember = "НаименованиеУчЛесничества" : cmb.DisplayMember = "НаименованиеУчЛесничества"
-                    Case 11 : cmb.DataSource = ds.Tables("Сп_Порода") : cmb.ValueMember = "КодПороды" : cmb.DisplayMember = "Наименование"
+                    Case 5 : cmb.DataSource = ds.Tables("Сп_ОбъектЛС_14") : cmb.ValueMember = "Наименование"
+                    Case 6 : cmb.DataSource = New DataView(ds.Tables("Словарь_УчЛесничеств")) : cmb.ValueMember = "НаименованиеУчЛесничества"
+                    Case 11 : cmb.DataSource = ds.Tables("Сп_Порода") : cmb.ValueMember = "Наименование"
                 End Select
+                cmb.DisplayMember = cmb.ValueMember
                 col = cmb
             Else
                 col = New DataGridViewTextBoxColumn
@@ -267,9 +272,10 @@ Public Class frmContracts
 
     ''' <summary>Введённое в сетках принимается в их таблицы.</summary>
     Private Sub Принять()
-        dgv_Данные.EndEdit()
-        dgv_Плюс.EndEdit()
-        If TypeOf dgv_Данные.DataSource Is DataView Then Me.BindingContext(dgv_Данные.DataSource).EndCurrentEdit()
+        For Each grid As DataGridView In {dgv_Данные, dgv_Плюс}
+            grid.EndEdit()
+            If grid.DataSource IsNot Nothing Then Me.BindingContext(grid.DataSource).EndCurrentEdit()
+        Next
     End Sub
 
     ''' <summary>Итоговые строки только для чтения.</summary>
@@ -319,6 +325,15 @@ Public Class frmContracts
         isCalc = True
         ПересчитатьИтоги()
         isCalc = False
+    End Sub
+
+    ''' <summary>Выбранные объект и порода формы 14 дают свои коды.</summary>
+    Private Sub dgv_Объекты_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgv_Данные.CellValueChanged, dgv_Плюс.CellValueChanged
+        If номерГЛР_безООПТ <> "14" Or e.RowIndex < 0 Or (e.ColumnIndex <> 5 And e.ColumnIndex <> 11) Then Exit Sub
+        Dim grid As DataGridView = sender
+        Dim codeColumn As String = IIf(e.ColumnIndex = 5, "КодОбъектаЛС", "КодПороды")
+        Dim found As DataRow() = ds.Tables(IIf(e.ColumnIndex = 5, "Сп_ОбъектЛС_14", "Сп_Порода")).Select("Наименование = '" & grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Replace("'", "''") & "'")
+        If found.Length > 0 Then CType(grid.Rows(e.RowIndex).DataBoundItem, DataRowView)(codeColumn) = found(0)(codeColumn)
     End Sub
 
     Private Sub dgv_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles dgv_Данные.DataError, dgv_Плюс.DataError
@@ -384,10 +399,17 @@ Public Class frmContracts
         gridActive = sender
     End Sub
 
+    ''' <summary>Новый объект формы 14 в сетке, где стоит курсор.</summary>
+    Private Sub btn_Добавить_Click(sender As Object, e As EventArgs) Handles btn_Добавить.Click
+        Dim grid As DataGridView = If(gridActive, dgv_Данные)
+        CType(grid.DataSource, DataTable).Rows.Add()
+        grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells(5)
+    End Sub
+
     ''' <summary>Объект формы 14, выбранный в сетке, удаляется из своей таблицы.</summary>
     Private Sub btn_Удалить_Click(sender As Object, e As EventArgs) Handles btn_Удалить.Click
         Dim grid As DataGridView = If(gridActive, dgv_Данные)
-        If grid.CurrentRow Is Nothing OrElse grid.CurrentRow.IsNewRow Then Exit Sub
+        If grid.CurrentRow Is Nothing Then Exit Sub
         If deleteRow(IIf(grid Is dgv_Данные, "1", "2"), grid.CurrentRow) Then
             CType(grid.CurrentRow.DataBoundItem, DataRowView).Delete()
         Else

@@ -49,13 +49,21 @@ Public Class ДанныеTests
         Dim frm = Запустить("14")
         Подтвердить(frm, "50", "01")
         Dim data = ВводДанных(frm)
-        Dim objects = CType(data.dgv_Данные.DataSource, DataTable)
-        objects.Rows.Add(Nothing, Nothing, "01", Nothing, "01", "Дмитровское участковое", "Урочище 1", "12", "3", 2.5, "Да", "2020", 1)
-        objects.Rows.Add(Nothing, Nothing, "02", Nothing, "02", "Северное участковое", "Урочище 2", "14", "5", 4, "Нет", "2021", 1)
-        CType(data.dgv_Плюс.DataSource, DataTable).Rows.Add(Nothing, Nothing, "04", Nothing, "03", "Северное участковое", "", "7", "1", 0, "Да", "", 3)
+        For Each values In {New Object() {data.dgv_Данные, "Лесосеменная плантация", "Дмитровское участковое", "Урочище 1", 2.5, "Сосна обыкновенная"},
+                            New Object() {data.dgv_Данные, "Постоянный лесосеменной участок", "Северное участковое", "Урочище 2", 4, "Ель европейская"},
+                            New Object() {data.dgv_Плюс, "Плюсовое дерево", "Северное участковое", "", 0, "Лиственница сибирская"}}
+            Dim grid As DataGridView = values(0)
+            grid.Focus()
+            data.btn_Добавить.PerformClick()
+            Dim row = grid.Rows(grid.Rows.Count - 1)
+            For Each cv In {5, 6, 7, 10, 11}.Zip(values.Skip(1), Function(c, v) New With {c, v})
+                Ввести(row.Cells(cv.c), cv.v)
+            Next
+        Next
         data.btn_Сохранить.PerformClick()
         Assert.Equal(2, Запрос("SELECT * FROM Данные_14ГЛР").Rows.Count)
 
+        data.dgv_Данные.Focus()
         data.dgv_Данные.CurrentCell = data.dgv_Данные.Rows(0).Cells(7)
         data.btn_Удалить.PerformClick()
         data.Close()

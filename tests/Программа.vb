@@ -131,12 +131,23 @@ Public Module Программа
         Return Application.OpenForms.OfType(Of frmContracts).Last()
     End Function
 
-    ''' <summary>Пишет значение в ячейку сетки, как при вводе пользователя.</summary>
+    ''' <summary>Пишет значение в ячейку строки с этим текстом, как при вводе пользователя.</summary>
     Public Sub Ввести(grid As DataGridView, rowText As String, column As String, value As Object)
         Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) c.Visible AndAlso c.ReadOnly AndAlso c.FormattedValue.ToString = rowText))
-        grid.CurrentCell = row.Cells(column)
+        Ввести(row.Cells(column), value)
+    End Sub
+
+    ''' <summary>Пишет значение в ячейку или выбирает его из её списка.</summary>
+    Public Sub Ввести(cell As DataGridViewCell, value As Object)
+        Dim grid As DataGridView = cell.DataGridView
+        grid.CurrentCell = cell
         grid.BeginEdit(True)
-        grid.EditingControl.Text = CStr(value)
+        If TypeOf grid.EditingControl Is ComboBox Then
+            Dim cmb As ComboBox = grid.EditingControl
+            cmb.SelectedIndex = cmb.FindStringExact(CStr(value))
+        Else
+            grid.EditingControl.Text = CStr(value)
+        End If
         grid.EndEdit()
     End Sub
 
