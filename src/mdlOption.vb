@@ -1762,7 +1762,7 @@ Module mdlOption
         Dim accCodeBaseVersion As String = ""
         dict_Version.TryGetValue(номерГЛР, accCodeBaseVersion)
 
-        Dim accProject As String = IIf(номерГЛР.Contains("ООПТ"), "ООПТ", IIf(номерГЛР.Contains("МО"), "МО", ""))
+        Dim accProject As String = IIf(номерГЛР.Contains("ООПТ"), "ООПТ", IIf(номерГЛР.Contains("МО"), "МО", IIf(номерГЛР.Contains("ГЛ"), "ГЛ", "")))
 
         ' For номерГЛР "15_ООПТ" and version 1.0 the name is "БД_15_ГЛР_ООПТ_1.0". For "9" it is
         ' "БД_9_ГЛР_1.0", with no variant and no extra underscore.

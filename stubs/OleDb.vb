@@ -24,6 +24,11 @@ Namespace Global.System.Data.OleDb
         Friend Readers As New List(Of OleDbDataReader)
         Public Property ConnectionString As String
 
+        Shared Sub New()
+            SqliteFunction.RegisterFunction(GetType(JetMid))
+            SqliteFunction.RegisterFunction(GetType(JetMonth))
+        End Sub
+
         Public Sub New()
         End Sub
 
@@ -49,8 +54,6 @@ Namespace Global.System.Data.OleDb
             If Not IO.File.Exists(file) Then Throw New FileNotFoundException("Could not find file '" & file & "'.", file)
             Sqlite = New SqliteConnection("Data Source=" & file & ";Version=3;Default Timeout=30")
             Sqlite.Open()
-            SqliteFunction.RegisterFunction(GetType(JetMid))
-            SqliteFunction.RegisterFunction(GetType(JetMonth))
         End Sub
 
         Public Sub Close()
