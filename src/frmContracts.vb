@@ -248,7 +248,7 @@ Public Class frmContracts
     End Sub
 
     Private Function ВыбранноеЛесничество() As String
-        Return IIf(cmbox_Лесничество.SelectedValue Is Nothing, "", cmbox_Лесничество.SelectedValue.ToString)
+        Return If(cmbox_Лесничество.SelectedValue Is Nothing, "", cmbox_Лесничество.SelectedValue.ToString)
     End Function
 #End Region
 
@@ -257,7 +257,7 @@ Public Class frmContracts
     Private Sub Фильтр()
         If Not isLoaded OrElse номерГЛР_безООПТ = "14" OrElse Not TypeOf dgv_Данные.DataSource Is DataView Then Exit Sub
         Dim filter As String = "КодЛесничества = '" & ВыбранноеЛесничество().Replace("'", "''") & "'"
-        If cmbox_Раздел.Visible AndAlso cmbox_Раздел.SelectedValue IsNot Nothing AndAlso cmbox_Раздел.SelectedValue.ToString <> "0" Then
+        If cmbox_Раздел.Tag IsNot Nothing AndAlso cmbox_Раздел.SelectedValue IsNot Nothing AndAlso cmbox_Раздел.SelectedValue.ToString <> "0" Then
             filter &= String.Format(" AND {0} = '{1}'", cmbox_Раздел.Tag, cmbox_Раздел.SelectedValue.ToString.Replace("'", "''"))
         End If
         CType(dgv_Данные.DataSource, DataView).RowFilter = filter
