@@ -29,18 +29,9 @@ Namespace Global.System.Data.OleDb
             SqliteFunction.RegisterFunction(GetType(JetMonth))
         End Sub
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(connectionString As String)
             Me.ConnectionString = connectionString
         End Sub
-
-        Public ReadOnly Property State As ConnectionState
-            Get
-                Return IIf(Sqlite Is Nothing, ConnectionState.Closed, ConnectionState.Open)
-            End Get
-        End Property
 
         ''' <summary>The file named by Data Source, with "\" read as the path separator.</summary>
         Friend Shared Function FileOf(connectionString As String) As String
@@ -136,10 +127,6 @@ Namespace Global.System.Data.OleDb
         Public Sub New()
         End Sub
 
-        Public Sub New(sql As String)
-            CommandText = sql
-        End Sub
-
         Public Sub New(sql As String, connection As OleDbConnection)
             CommandText = sql
             Me.Connection = connection
@@ -207,12 +194,6 @@ Namespace Global.System.Data.OleDb
         Default Public ReadOnly Property Item(i As Integer) As Object
             Get
                 Return reader.GetValue(i)
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(name As String) As Object
-            Get
-                Return reader.GetValue(reader.GetOrdinal(name))
             End Get
         End Property
 
