@@ -177,6 +177,7 @@ Public Class frmMain
 
             '########################################
         Catch ex As Exception
+            MsgBox("Ошибка при создании выходного документа: " & vbNewLine & ex.Message, vbExclamation, "Ошибка")
         Finally
             ' The cursor is reset in Finally, so it is also restored when the user answers No or
             ' when errors stop the export.
@@ -217,6 +218,7 @@ Public Class frmMain
             СоздатьПересФайл(cmbox_СубъектРФ.Text.ToString, cmbox_Лесничество.Text.ToString, cmbox_ПериодОтчета.Text.ToString)
             '########################################
         Catch ex As Exception
+            MsgBox("Ошибка при создании транспортного файла!" & vbNewLine & ex.Message, vbExclamation, "Ошибка")
         Finally
             Cursor = Cursors.Arrow
         End Try
@@ -323,7 +325,7 @@ Public Class frmMain
         Using conn As New OleDbConnection(String.Format(strConnBD, strBD))
             conn.Open()
             Dim lastNStr As String = ""
-            Dim msg As String = "В строке {0} '{1}' графа 'Годовой объем мероприятий, выполненный, ВСЕГО' больше графы 'Годовой объем мероприятий, выполненный в том числе лицами, использующими леса '."
+            Dim msg As String = "В строке {0} '{1}' графа 'Годовой объем мероприятий, выполненный, ВСЕГО' меньше графы 'Годовой объем мероприятий, выполненный в том числе лицами, использующими леса '."
 
             ' Flags rows where ОбъёмВыполнение minus ОбъёмВыполнениеЛица is below zero, only for
             ' activity types whose Доступ is nonzero. Разница and the two volumes are selected,
@@ -331,14 +333,13 @@ Public Class frmMain
             Dim cm As New OleDb.OleDbCommand("SELECT SL.НаименованиеЛесничества, SP.КодСтроки, Trim([Наименование]) AS NStr, [ОбъёмВыполнение]-[ОбъёмВыполнениеЛица] AS Разница, " + _
                                              "D_15.ОбъёмВыполнение, D_15.ОбъёмВыполнениеЛица FROM Сп_ВидыМероприятий_15 AS SP INNER JOIN (Данные_15ГЛР AS D_15 INNER JOIN " + _
                                              "Словарь_Лесничеств AS SL ON (D_15.КодСубъектаРФ = SL.КодСубъектаРФ) AND (D_15.КодЛесничества = SL.КодЛесничества)) " + _
-                                             "ON SP.КодВидыМероприятий = D_15.КодВидыМероприятий WHERE ((([ОбъёмВыполнение]-[ОбъёмВыполнениеЛица])<0) AND ((SP.[Доступ])<>0));", conn)
+                                             "ON SP.КодВидыМероприятий = D_15.КодВидыМероприятий WHERE ((([ОбъёмВыполнение]-[ОбъёмВыполнениеЛица])<0) AND ((SP.[Доступ])<>0)) ORDER BY SL.НаименованиеЛесничества, D_15.КодВидыМероприятий;", conn)
             Dim dr As OleDb.OleDbDataReader = cm.ExecuteReader()
             If IO.File.Exists(fileErrors) Then
-                ' This ends every running Notepad process on the machine, not only the one showing
-                ' the log.
+                ' Ends only the Notepad windows that show the log, which is rewritten below.
                 Dim np_NotePads() As Process = Process.GetProcessesByName("notepad")
                 For Each lp_NotePad As Process In np_NotePads
-                    lp_NotePad.Kill()
+                    If lp_NotePad.MainWindowTitle.Contains(IO.Path.GetFileNameWithoutExtension(fileErrors)) Then lp_NotePad.Kill()
                 Next
             End If
 
@@ -351,7 +352,7 @@ Public Class frmMain
             While dr.Read
                 ' The timestamp is written once, before the first error only. A clean run leaves
                 ' just the separator line.
-                If isDirty = False Then WriterTXT(fileErrors, Now.ToString("yyyy.MM.dd hh:mm:ss"), True)
+                If isDirty = False Then WriterTXT(fileErrors, Now.ToString("yyyy.MM.dd HH:mm:ss"), True)
 
                 ' A forestry header is written whenever the name differs from the previous row's.
                 ' There is one header per forestry only when the query returns that forestry's
@@ -393,14 +394,14 @@ Public Class frmMain
             If IO.File.Exists(fileErrors) Then
                 Dim np_NotePads() As Process = Process.GetProcessesByName("notepad")
                 For Each lp_NotePad As Process In np_NotePads
-                    lp_NotePad.Kill()
+                    If lp_NotePad.MainWindowTitle.Contains(IO.Path.GetFileNameWithoutExtension(fileErrors)) Then lp_NotePad.Kill()
                 Next
             End If
 
             WriterTXT(fileErrors, "-".PadLeft(30), False)
             isDirty = False
             While dr.Read
-                If isDirty = False Then WriterTXT(fileErrors, Now.ToString("yyyy.MM.dd hh:mm:ss"), True)
+                If isDirty = False Then WriterTXT(fileErrors, Now.ToString("yyyy.MM.dd HH:mm:ss"), True)
 
                 If lastNStr <> dr(0).ToString Then
                     lastNStr = dr(0).ToString
@@ -426,19 +427,19 @@ Public Class frmMain
             Dim cm As New OleDb.OleDbCommand("SELECT Словарь_Лесничеств.НаименованиеЛесничества, Сп_ТипДороги_17.Наименование, Данные_17ГЛР.ВсегоОП, Данные_17ГЛР.АрендаОП " + _
                                              "FROM (Сп_ТипДороги_17 INNER JOIN Данные_17ГЛР ON Сп_ТипДороги_17.КодТипаДороги = Данные_17ГЛР.КодТипаДороги) INNER JOIN Словарь_Лесничеств ON " + _
                                              "(Данные_17ГЛР.КодЛесничества = Словарь_Лесничеств.КодЛесничества) AND (Данные_17ГЛР.КодСубъектаРФ = Словарь_Лесничеств.КодСубъектаРФ) " + _
-                                             "WHERE (((Данные_17ГЛР.ВсегоОП)<[Данные_17ГЛР].[АрендаОП])) ORDER BY Данные_17ГЛР.КодТипаДороги;", conn)
+                                             "WHERE (((Данные_17ГЛР.ВсегоОП)<[Данные_17ГЛР].[АрендаОП])) ORDER BY Словарь_Лесничеств.НаименованиеЛесничества, Данные_17ГЛР.КодТипаДороги;", conn)
             Dim dr As OleDb.OleDbDataReader = cm.ExecuteReader()
             If IO.File.Exists(fileErrors) Then
                 Dim np_NotePads() As Process = Process.GetProcessesByName("notepad")
                 For Each lp_NotePad As Process In np_NotePads
-                    lp_NotePad.Kill()
+                    If lp_NotePad.MainWindowTitle.Contains(IO.Path.GetFileNameWithoutExtension(fileErrors)) Then lp_NotePad.Kill()
                 Next
             End If
 
             WriterTXT(fileErrors, "-".PadLeft(30), False)
             isDirty = False
             While dr.Read
-                If isDirty = False Then WriterTXT(fileErrors, Now.ToString("yyyy.MM.dd hh:mm:ss"), True)
+                If isDirty = False Then WriterTXT(fileErrors, Now.ToString("yyyy.MM.dd HH:mm:ss"), True)
 
                 If lastNStr <> dr(0).ToString Then
                     lastNStr = dr(0).ToString
@@ -463,11 +464,16 @@ Public Class frmMain
 
     Private Sub btn_ОбновитьСловари_Click(sender As Object, e As EventArgs) Handles btn_ОбновитьСловари.Click
         Cursor = Cursors.WaitCursor
-        m_ОбновитьСловари()
-        ' Lists are rebuilt only after the dictionaries have been refreshed and re-read.
-        If m_ВзятьСловари() = False Then Throw New MyException("Не могу взять словари!")
+        Try
+            m_ОбновитьСловари()
+            ' Lists are rebuilt only after the dictionaries have been refreshed and re-read.
+            If m_ВзятьСловари() = False Then Throw New MyException("Не могу взять словари!")
 
-        m_ОбновлениеСписковСубЛесн(cmbox_СубъектРФ, cmbox_Лесничество, cmbox_ПериодОтчета, 0, 4)
-        Cursor = Cursors.Default
+            m_ОбновлениеСписковСубЛесн(cmbox_СубъектРФ, cmbox_Лесничество, cmbox_ПериодОтчета, 0, 4)
+        Catch ex As Exception
+            MsgBox(ex.Message, vbExclamation, "Error")
+        Finally
+            Cursor = Cursors.Default
+        End Try
     End Sub
 End Class

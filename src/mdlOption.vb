@@ -402,7 +402,7 @@ Module mdlOption
 "Sum(IIf(NoWood.ll1_46 Is Null,0,NoWood.ll1_46)) AS ЛинОбъект, " &
 "Sum(IIf(NoWood.ll1_47 Is Null,0,NoWood.ll1_47)) AS ДревИные, " &
 "Sum(IIf(NoWood.ll1_48 Is Null,0,NoWood.ll1_48)) AS Религия, " &
-"Sum(IIf(NoWood.ll1_49 Is Null,0,NoWood.ll1_49)) AS or ИзыскательскиеРаботы<>0, " &
+"Sum(IIf(NoWood.ll1_49 Is Null,0,NoWood.ll1_49)) AS ИныеВиды, " &
 "Sum(IIf(NoWood.ИзыскательскиеРаботы Is Null,0,NoWood.ИзыскательскиеРаботы)) AS ИзыскательскиеРаботы " &
 "FROM ((Договоры AS Dog LEFT JOIN " &
 "(SELECT КодСубъектаРФ, КодЛесничества, НомерДоговора, ДатаДоговора, Sum(IIf([КодВидИcпользованияЛесов]='01000',[ВсегоФактВсего],0))/1000 AS ll4_01, " &
@@ -773,9 +773,9 @@ Module mdlOption
                                     ' another position. Target column 14 takes source column 19,
                                     ' and target columns 15 to 19 each take the source column one
                                     ' to the left (15 from 14, up to 19 from 18). Values that read
-                                    ' as "True" or "False" go in unchanged, everything else as
-                                    ' text. Columns outside 14..19 fall through to the branches
-                                    ' below.
+                                    ' as "True" or "False" go in unchanged, an empty value as
+                                    ' NULL, everything else as text. Columns outside 14..19 fall
+                                    ' through to the branches below.
                                     If {"1.0", "1.1"}.Contains(version_Imp) And j > 13 And j < 20 And номерГЛР = "9" Then
 
                                         If j = 14 Then
@@ -783,14 +783,14 @@ Module mdlOption
                                             cmd.Parameters.AddWithValue(listColumns_Base(j),
                             IIf({"False", "True"}.Contains(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(19)).ToString),
                             dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(19)),
-                            dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(19)).ToString)
+                            IIf(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(19)).ToString = "", DBNull.Value, dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(19)).ToString))
                             )
                                         ElseIf j > 14 Then
 
                                             cmd.Parameters.AddWithValue(listColumns_Base(j),
                                             IIf({"False", "True"}.Contains(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j - 1)).ToString),
                                             dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j - 1)),
-                                            dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j - 1)).ToString)
+                                            IIf(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j - 1)).ToString = "", DBNull.Value, dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j - 1)).ToString))
                                             )
                                         End If
 
@@ -820,13 +820,13 @@ Module mdlOption
 
                                         ElseIf dsImp.Tables(_tbl).Columns(listColumns_connct(j)).DataType.ToString = "System.Int32" Or dsImp.Tables(_tbl).Columns(listColumns_connct(j)).DataType.ToString = "System.Decimal" Then
                                             'пустые decimal 
-                                            cmd.Parameters.AddWithValue(listColumns_Base(j), IIf(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j)).ToString = "", DBNull.Value, dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j))).ToString)
+                                            cmd.Parameters.AddWithValue(listColumns_Base(j), IIf(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j)).ToString = "", DBNull.Value, dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j)).ToString))
 
                                         ElseIf dsImp.Tables(_tbl).Columns(listColumns_connct(j)).DataType.ToString = "System.Boolean" Then
                                             ' An empty yes/no value becomes False.
                                             cmd.Parameters.AddWithValue(listColumns_Base(j), IIf(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j)).ToString = "", False, dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j))))
                                         Else
-                                            cmd.Parameters.AddWithValue(listColumns_Base(j), dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j)).ToString)
+                                            cmd.Parameters.AddWithValue(listColumns_Base(j), IIf(dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j)).ToString = "", DBNull.Value, dsImp.Tables(_tbl).Rows(i).Item(listColumns_connct(j)).ToString))
                                         End If
                                     End If
 
@@ -843,6 +843,7 @@ Module mdlOption
                     ' The current file is rolled back and the remaining files are not processed.
                     ' Exit Sub still runs Finally.
                     tran.Rollback()
+                    connect.Close()
                     errors = "Ошибки во время импорта: " & ex.Message
                     WriterTXT(fileProtocol, errors, True)
                     MsgBox("Ошибка Импорта базы " & номерГЛР & "-ГЛР: " & vbNewLine & ex.Message, vbExclamation, "Oшибка")
@@ -1229,7 +1230,7 @@ Module mdlOption
 
         Do Until strLineField Is Nothing
             strLineField = sReader.ReadLine()
-            listLines.Add(strLineField)
+            If strLineField IsNot Nothing Then listLines.Add(strLineField)
         Loop
 
         sReader.Close()
@@ -1571,7 +1572,7 @@ Module mdlOption
         Dim iFileLen As Integer = BitConverter.ToInt32(bytes, 0)
 
         bytes = New Byte(iFileLen) {}
-        zipStream.Read(bytes, 0, bytes.Length)
+        zipStream.Read(bytes, 0, iFileLen)
 
         ' Names may contain subfolders. Missing directories are created, and an existing file of
         ' the same name is replaced (FileMode.Create).
@@ -1701,7 +1702,7 @@ Module mdlOption
                 Dim processes As Process()
                 processes = Process.GetProcessesByName("notepad")
                 For Each p As Process In processes
-                    p.Kill()
+                    If p.MainWindowTitle.Contains(Path.GetFileNameWithoutExtension(nameFile)) Then p.Kill()
                 Next
                 File.Delete(nameFile)
             End If
@@ -1851,7 +1852,7 @@ Module mdlOption
                         Dim cnlite As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dlg.FileName & ";Extended Properties=""Excel 8.0;HDR=YES;"""
                         ' HDR=YES takes the first row of each sheet as column names; the names in
                         ' GetColumns must match those headers. Excel 8.0 means an .xls workbook.
-                        Dim connect_XL As New OleDbConnection(cnlite)
+                        Using connect_XL As New OleDbConnection(cnlite)
                         '3-------Очищаем и заполняем
                         connect_XL.Open()
                         For Each _key_ As KeyValuePair(Of String, String) In dictSls
@@ -1895,6 +1896,7 @@ Module mdlOption
 
                         tran.Commit()
                         connect_XL.Close()
+                        End Using
 
                     Catch ex As Exception
                         tran.Rollback()
@@ -2016,7 +2018,7 @@ Module mdlOption
     Function m_ИзменитьООПТ(mode As Boolean) As Boolean
         Dim strSql As String = ""
         Try
-            ОчиститьВход("1")
+            If ОчиститьВход("1") = False Then Return False
 
             Using connect As New OleDbConnection(String.Format(strConnBD, strBD))
                 connect.Open()
@@ -2039,6 +2041,7 @@ Module mdlOption
 
                 '-Вносим изменной 
                 cmd.CommandText = String.Format("UPDATE Версия SET ООПТ={0}", IIf(mode, "True", "False"))
+                cmd.ExecuteNonQuery()
                 connect.Close()
             End Using
             Return True
@@ -2073,11 +2076,15 @@ Module mdlOption
         Using connect As New OleDbConnection(String.Format(strConnBD, strBD))
 
             connect.Open()
+            ' All steps commit together or not at all, the scratch table included.
+            Dim tran As OleDbTransaction = connect.BeginTransaction(IsolationLevel.ReadCommitted)
             Try
                 Dim cmd_Vid As New OleDbCommand
                 Dim cmd As New OleDbCommand
 
                 cmd_Vid.Connection = connect
+                cmd_Vid.Transaction = tran
+                cmd.Transaction = tran
 
                 ' Данные_16ГЛР2 must not exist when this runs, because SELECT INTO creates it and
                 ' fails if it is already there. It is dropped after the loop.
@@ -2095,8 +2102,9 @@ Module mdlOption
 
                     ' For each pair, the two codes are added up per subject and district and
                     ' written back under the first code only. For example, 10200 with 2 and 10400
-                    ' with 3 become one 10200 row with 5, and no 10400 row remains.
-                    sql = "SELECT D16.КодСубъектаРФ, D16.КодЛесничества, Sum(D16.ОбъёмУстан) AS [Sum-ОбъёмУстан], Sum(D16.ОбъёмВыполнение) AS [Sum-ОбъёмВыполнение], Sum(D16.ОбъёмВыполнениеЛица) AS [Sum-ОбъёмВыполнениеЛица] FROM Данные_16ГЛР2 AS D16 " &
+                    ' with 3 become one 10200 row with 5, and no 10400 row remains. An empty
+                    ' figure counts as 0, as the data screen shows it.
+                    sql = "SELECT D16.КодСубъектаРФ, D16.КодЛесничества, Sum(IIf(D16.ОбъёмУстан Is Null,0,D16.ОбъёмУстан)) AS [Sum-ОбъёмУстан], Sum(IIf(D16.ОбъёмВыполнение Is Null,0,D16.ОбъёмВыполнение)) AS [Sum-ОбъёмВыполнение], Sum(IIf(D16.ОбъёмВыполнениеЛица Is Null,0,D16.ОбъёмВыполнениеЛица)) AS [Sum-ОбъёмВыполнениеЛица] FROM Данные_16ГЛР2 AS D16 " &
                             "WHERE (((D16.КодВидыМероприятий)='" & strDel.Key & "' Or (D16.КодВидыМероприятий)='" & strDel.Value & "')) " &
                             "GROUP BY D16.КодСубъектаРФ, D16.КодЛесничества;"
 
@@ -2129,7 +2137,9 @@ Module mdlOption
                 Next
                 cmd_Vid.CommandText = "DROP  TABLE  Данные_16ГЛР2 "
                 cmd_Vid.ExecuteNonQuery()
+                tran.Commit()
             Catch ex As Exception
+                tran.Rollback()
                 MsgBox(ex.Message, vbExclamation, "Error")
                 MsgBox("Что-то пошло не так при пересчете значений строк", vbExclamation, "Ошибка в данных")
             Finally

@@ -5,7 +5,7 @@
 ' DELETE * FROM, SELECT … INTO, UPDATE … INNER JOIN … SET, SET alias.column, '+' joining text,
 ' ORDER BY before UNION, names that start with a digit; Mid and Month are SQLite functions of this file; @name and ? parameters
 ' are bound by position; text given to a number or date column is read in the current culture,
-' as Jet reads it.
+' as Jet reads it, and an empty text parameter there is refused, as Jet refuses it.
 Imports System.Globalization
 Imports System.IO
 Imports System.Text.RegularExpressions
@@ -430,7 +430,8 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>
         ''' INSERT INTO T (columns) VALUES (…): text given to a number or date column is read in the
-        ''' current culture, as Jet reads it; empty text there is NULL.
+        ''' current culture, as Jet reads it; empty text there is NULL in the SQL and refused as a
+        ''' parameter.
         ''' </summary>
         Private Sub CoerceInsert(t As List(Of String), values As List(Of Object), conn As SqliteConnection)
             Dim valuesAt As Integer = FindTop(t, "VALUES", 0)
@@ -467,7 +468,10 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Private Function JetValue(text As String, type As String, literal As Boolean) As Object
-            If text.Trim() = "" Then Return IIf(literal, "NULL", DBNull.Value)
+            If text.Trim() = "" Then
+                If Not literal Then Throw New InvalidCastException("Data type mismatch in criteria expression.")
+                Return "NULL"
+            End If
             If type = "DOUBLE" Then
                 Dim d As Double = Double.Parse(text, NumberStyles.Float, CultureInfo.CurrentCulture)
                 Return IIf(literal, d.ToString("R", CultureInfo.InvariantCulture), d)

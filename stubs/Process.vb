@@ -1,8 +1,8 @@
 ' STAND-IN for opening a file or folder with System.Diagnostics.Process.Start(path): on Windows the
 ' shell opens it; Mono here runs the path itself and never reaches the desktop's handler. Only the
 ' members this program calls. Start hands the path ("\" read as the path separator) to the
-' desktop's xdg-open (Debian's xdg-utils); GetProcessesByName and Kill hand on to the framework's
-' Process class.
+' desktop's xdg-open (Debian's xdg-utils); GetProcessesByName, MainWindowTitle and Kill hand on to
+' the framework's Process class.
 Imports System.Reflection
 
 Namespace Global.System.Diagnostics
@@ -26,6 +26,12 @@ Namespace Global.System.Diagnostics
             Dim list As Array = Framework.GetMethod("GetProcessesByName", {GetType(String)}).Invoke(Nothing, {processName})
             Return (From p As Object In list Select New Process(p)).ToArray()
         End Function
+
+        Public ReadOnly Property MainWindowTitle As String
+            Get
+                Return Framework.GetProperty("MainWindowTitle").GetValue(process)
+            End Get
+        End Property
 
         Public Sub Kill()
             Framework.GetMethod("Kill", Type.EmptyTypes).Invoke(process, Nothing)

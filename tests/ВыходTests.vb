@@ -17,7 +17,10 @@ Public Class ВыходTests
         Assert.Contains("Ошибок нет.", Ответить(Sub() frm.btn_Контроль.PerformClick()).Single())
 
         Запрос("INSERT INTO Данные_9ГЛР (КодСубъектаРФ, КодЛесничества, КодВидПраваПользования, ДревесинаГа, Древесина) VALUES ('50', '02', '1', 3, 0), ('50', '02', '2', 0, 2), ('50', '01', '1', 4, 1)")
+        Dim notepad = Блокнот()
         frm.btn_Контроль.PerformClick()
+        Assert.False(CBool(notepad.HasExited))
+        notepad.Kill()
         Dim lines = Текст("ПротоколКонтроля.txt").Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Contains("КЛИНСКОЕ", lines)
         Assert.Contains("В строке  'Аренда' не заполнена графа 'Заготовка древесины, объём'.", lines)
@@ -59,7 +62,20 @@ Public Class ВыходTests
         Assert.Empty(Directory.GetFiles(Path.Combine(Папка, "Выходные_документы")))
         Threading.Thread.Sleep(500)
         Assert.EndsWith("ПротоколКонтроля.txt", IO.File.ReadAllLines(Открытые).Last())
+
+        Assert.Contains("Ошибка при создании выходного документа", БезБазы(Sub() frm.btn_Экспорт.PerformClick())(1))
     End Sub
+
+    ''' <summary>Действие с ответом ДА, пока файла базы нет на месте (сообщения программы).</summary>
+    Private Shared Function БезБазы(action As Action) As List(Of String)
+        Dim file = strBD.Replace("\", "/")
+        IO.File.Move(file, file & ".aside")
+        Try
+            Return Ответить(action, DialogResult.Yes, DialogResult.OK)
+        Finally
+            IO.File.Move(file & ".aside", file)
+        End Try
+    End Function
 
     <Fact>
     Public Sub Экспорт_Форма14_ОбъектыОбеихТаблиц()
@@ -100,6 +116,8 @@ Public Class ВыходTests
             gz.CopyTo(output)
         End Using
         Assert.Equal(8.0, Запрос("SELECT Охота FROM Данные_9ГЛР", unpacked).Rows(0)(0))
+
+        Assert.Contains("Ошибка при создании транспортного файла", БезБазы(Sub() frm.btn_Пересылка.PerformClick())(1))
     End Sub
 
     ''' <summary>База формы в папке Загрузка: копия базы сборки с организацией и данными.</summary>
@@ -116,18 +134,18 @@ Public Class ВыходTests
         Assert.Contains("В папке Загрузка нет БД для импорта.", Ответить(Sub() frm.btn_Импорт.PerformClick()).Single())
 
         Запрос("INSERT INTO Данные_9ГЛР (КодСубъектаРФ, КодЛесничества, КодВидПраваПользования, Охота) VALUES ('50', '01', '1', 1), ('50', '02', '1', 2)")
-        ВЗагрузку("клин.mdb", "БД_9_ГЛР_3.0.mdb", "INSERT INTO Вход VALUES ('50', '02'); INSERT INTO Данные_9ГЛР (КодСубъектаРФ, КодЛесничества, КодВидПраваПользования, Охота, Живица) VALUES ('50', '02', '2', 20, 1.5)")
+        ВЗагрузку("клин.mdb", "БД_9_ГЛР_3.0.mdb", "INSERT INTO Вход VALUES ('50', '02'); INSERT INTO Данные_9ГЛР (КодСубъектаРФ, КодЛесничества, КодВидПраваПользования, Охота, Живица) VALUES ('50', '02', '2', 20, 1.5), ('50', '02', '3', 7, NULL)")
         ВЗагрузку("архангельск.mdb", "БД_9_ГЛР_3.0.mdb", "INSERT INTO Вход VALUES ('29', '01'); INSERT INTO Данные_9ГЛР (КодСубъектаРФ, КодЛесничества, КодВидПраваПользования, Охота) VALUES ('29', '01', '1', 9)")
         ВЗагрузку("форма15.mdb", "БД_15_ГЛР_3.0.mdb", "INSERT INTO Вход VALUES ('50', '03'); INSERT INTO Данные_9ГЛР (КодСубъектаРФ, КодЛесничества, КодВидПраваПользования, Охота) VALUES ('50', '03', '1', 9)")
         Ответить(Sub() frm.btn_Импорт.PerformClick())
 
         Dim rows = Запрос("SELECT КодЛесничества, КодВидПраваПользования, Охота, Живица FROM Данные_9ГЛР ORDER BY КодЛесничества")
-        Assert.Equal("01:1:1:0 02:2:20:1,5", String.Join(" ", rows.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray))))
+        Assert.Equal("01:1:1:0 02:2:20:1,5 02:3:7:", String.Join(" ", rows.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray))))
         Dim protocol = Текст("ПротоколЗагрузки.txt")
         Assert.Contains("Загружаемый файл принадлежит другому субъекту.", protocol)
         Assert.Contains("Загружаемый файл не является файлом АРМ 9-ГЛР", protocol)
         Assert.Contains("клин.mdb", protocol)
-        Assert.Contains("ИМПОРТИРОВАНО:  1 записей из 1", protocol)
+        Assert.Contains("ИМПОРТИРОВАНО:  2 записей из 2", protocol)
     End Sub
 
     <Fact>
@@ -138,6 +156,14 @@ Public Class ВыходTests
         Ответить(Sub() frm.btn_Импорт.PerformClick())
         Dim rows = Запрос("SELECT КодВидыМероприятий, ОбъёмУстан FROM Данные_16ГЛР ORDER BY КодВидыМероприятий")
         Assert.Equal("10100:4 10200:5", String.Join(" ", rows.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray))))
+
+        ' A pair with an empty figure is summed too; no row is lost, no scratch table stays.
+        IO.File.Delete(Path.Combine(Папка, "Загрузка", "дмитров.mdb"))
+        ВЗагрузку("клин.mdb", "БД_16_ГЛР_3.0.mdb", "INSERT INTO Вход VALUES ('50', '02'); INSERT INTO Данные_16ГЛР (КодСубъектаРФ, КодЛесничества, КодВидыМероприятий, ОбъёмУстан, ОбъёмВыполнение) VALUES ('50', '02', '10600', 4, NULL), ('50', '02', '10700', 1, NULL)")
+        Ответить(Sub() frm.btn_Импорт.PerformClick())
+        rows = Запрос("SELECT КодЛесничества, КодВидыМероприятий, ОбъёмУстан FROM Данные_16ГЛР ORDER BY КодЛесничества, КодВидыМероприятий")
+        Assert.Equal("01:10100:4 01:10200:5 02:10600:5", String.Join(" ", rows.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray))))
+        Assert.Empty(Запрос("SELECT name FROM sqlite_master WHERE name = 'Данные_16ГЛР2'").Rows)
     End Sub
 
     <Fact>
@@ -148,11 +174,15 @@ Public Class ВыходTests
         Next
         СоздаемНовуюВерсию = True
         Открыть()
+        ООПТ_МО_Или_Нет = "ГЛ" : dict_CodesBD = dict_CodesBD_ГЛ : dict_Version = dict_Version_ГЛ
+        Открыть()
+        ООПТ_МО_Или_Нет = ""
         СоздаемНовуюВерсию = False
         For Each n In {"4", "8", "9", "14", "15", "16", "17"}
             Dim version = Запрос("SELECT Версия, КодБазы FROM Версия", Path.Combine(Папка, "БД_" & n & "_ГЛР_3.0.mdb"))
             Assert.Equal("3.0|" & n.PadLeft(2, "0"c), String.Join("|", version.Rows.Cast(Of DataRow).Single().ItemArray))
         Next
+        Assert.Equal("3.0|16Г", String.Join("|", Запрос("SELECT Версия, КодБазы FROM Версия", Path.Combine(Папка, "БД_16_ГЛР_ГЛ_3.0.mdb")).Rows(0).ItemArray))
         номерГЛР = "17" : номерГЛР_безООПТ = "17"
         strBD = Path.Combine(Папка, "БД_17_ГЛР_3.0.mdb")
         Assert.Equal("17-ГЛР_3.0 - Главная", Открыть().Text)

@@ -112,6 +112,16 @@ Public Module Программа
         Return dt
     End Function
 
+    ''' <summary>Посторонний Блокнот: процесс notepad, который программа не открывала.</summary>
+    Public Function Блокнот() As Object
+        Dim file As String = Path.Combine(Папка, "notepad")
+        If Not IO.File.Exists(file) Then IO.File.Copy("/bin/sleep", file)
+        Mono.Unix.Native.Syscall.chmod(file, Mono.Unix.Native.FilePermissions.ACCESSPERMS)
+        ' The framework's Process: the program's stand-in has the same name.
+        Dim process As Type = GetType(Diagnostics.ProcessStartInfo).Assembly.GetType("System.Diagnostics.Process")
+        Return process.GetMethod("Start", {GetType(String), GetType(String)}).Invoke(Nothing, {file, "60"})
+    End Function
+
     Public Function Текст(file As String) As String
         Return IO.File.ReadAllText(Path.Combine(Папка, file), Encoding.GetEncoding(1251))
     End Function
