@@ -140,7 +140,7 @@ Public Class frmMain
 
 #End Region
 
-#Region "Главная. Блок Vychn dokumenti"
+#Region "Главная. Блок выходные документы"
     Private Sub btn_Экспорт_Click(sender As Object, e As EventArgs) Handles btn_Экспорт.Click
 
         Try

@@ -176,7 +176,7 @@ Module mdlOption
     Sub m_ВидГлавной(ByRef frm As frmMain)
 
         Dim flg As Boolean = False
-        Dim percentFixСolumn As Decimal = 0
+        Dim percentFixColumn As Decimal = 0
         Dim dctData As Dictionary(Of Integer, Boolean)
 
         Try
@@ -184,7 +184,7 @@ Module mdlOption
 
             ' flg is fixed at False, so this yields 0. Columns 0 and 3 then collapse to width 0,
             ' and columns 1 and 2 take 50 percent each.
-            percentFixСolumn = IIf(flg And False, 25, IIf(flg Or False, 33, 0))
+            percentFixColumn = IIf(flg And False, 25, IIf(flg Or False, 33, 0))
 
             'Присваиваем данные ширины ф-ле и пункту программы 
             dctData = New Dictionary(Of Integer, Boolean) From {
@@ -197,7 +197,7 @@ Module mdlOption
                 ' A column listed with False becomes Absolute with width 0, which hides it.
                 With frm.TableLayoutPanel7.ColumnStyles(Item.Key)
                     .SizeType = IIf(Item.Value, System.Windows.Forms.SizeType.Percent, System.Windows.Forms.SizeType.Absolute)
-                    .Width = IIf(Item.Value, percentFixСolumn, 0)
+                    .Width = IIf(Item.Value, percentFixColumn, 0)
                 End With
             Next
 
@@ -207,7 +207,7 @@ Module mdlOption
                 If (dctData.Keys.Contains(num)) = False Then
                     With frm.TableLayoutPanel7.ColumnStyles(num)
                         .SizeType = System.Windows.Forms.SizeType.Percent
-                        .Width = IIf(percentFixСolumn <> 0, percentFixСolumn, 50)
+                        .Width = IIf(percentFixColumn <> 0, percentFixColumn, 50)
                     End With
                 End If
             Next
@@ -297,11 +297,11 @@ Module mdlOption
                         End If
                     Next
                     Dim strs As String = ""
-                    Dim cв As List(Of String) = (From col As DataColumn In dtData.Columns.Cast(Of Object).Select(Function(col) CType(col, DataColumn))
+                    Dim columnNames As List(Of String) = (From col As DataColumn In dtData.Columns.Cast(Of Object).Select(Function(col) CType(col, DataColumn))
                                                  Select col.ColumnName).ToList
 
 
-                    strColumns = String.Join(",", cв)
+                    strColumns = String.Join(",", columnNames)
 
                     '-проходим по строкам выбранного запроса и записываем их
                     For Each rowData As DataRow In dtData.Rows
@@ -538,10 +538,10 @@ Module mdlOption
 
                 'считываем все таблицы в БД:
                 Dim Tables As DataTable = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-                'циклом перебиpaетсpя вся кол-во таблиц из бд
+                'циклом перебирается вся кол-во таблиц из бд
                 For i As Integer = 0 To Tables.Rows.Count - 1
                     Console.WriteLine(Tables.Rows(i)("TABLE_NAME").ToString)
-                    'циклом перебиpaетсpя вся кол-во таблиц из БД ГЛР-9
+                    'циклом перебирается вся кол-во таблиц из БД ГЛР-9
                     For j = 0 To listTbl_6.Count - 1
                         'если находим таблицу, увеличиваем счетчик на 1
                         If Tables.Rows(i)("TABLE_NAME").ToString = listTbl_6(j) Then k += 1
@@ -906,9 +906,9 @@ Module mdlOption
                 connect.Open()
                 'считываем все таблицы в БД:
                 Dim Tables As DataTable = connect.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-                'циклом перебиpaетсpя вся кол-во таблиц из бд
+                'циклом перебирается вся кол-во таблиц из бд
                 For i As Integer = 0 To Tables.Rows.Count - 1
-                    'циклом перебиpaетсpя вся кол-во таблиц из БД ГЛР-9
+                    'циклом перебирается вся кол-во таблиц из БД ГЛР-9
                     For j = 0 To listTbl_6.Count - 1
                         'если находим таблицу, уменьшаем счетчик на 1
                         If Tables.Rows(i)("TABLE_NAME").ToString = listTbl_6(j) Then
