@@ -229,7 +229,7 @@ Public Class frmMain
 #End Region
 
 #Region "Стандартные кнопки"
-    Private Sub btn_Дог24ОИП_Click(sender As Object, e As EventArgs) Handles btn_Ввод.Click
+    Private Sub btn_Ввод_Click(sender As Object, e As EventArgs) Handles btn_Ввод.Click
         Dim frm = New frmContracts
         frm.modeForm = 0
         frm.Show()

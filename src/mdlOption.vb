@@ -666,17 +666,17 @@ Module mdlOption
         Try
 
             'базы для импорта из папки Загрузка
-            Dim dlg As List(Of String) = (From file As String In Directory.EnumerateFiles(Application.StartupPath & "\Загрузка")
+            Dim listFiles As List(Of String) = (From file As String In Directory.EnumerateFiles(Application.StartupPath & "\Загрузка")
                                           Select file).Where(Function(file) file.ToString.EndsWith(".mdb")).ToList
             ' Exit Sub still passes through Finally. Both counters are 0 there, so the text in
             ' errors is what gets shown.
-            If dlg.Count = 0 Then
+            If listFiles.Count = 0 Then
                 errors = "В папке Загрузка нет БД для импорта."
                 Exit Sub
             End If
 
             'начинаем бежать по бд, найденная в папки загрузки
-            For Each fileName_imp As String In dlg
+            For Each fileName_imp As String In listFiles
                 _cnt_Import = 0
                 _cnt = 0
 
@@ -1819,7 +1819,7 @@ Module mdlOption
         Dim adp As New OleDbDataAdapter()
 
         Dim codes As String = ""
-        Dim codeLesn As String
+        Dim nameTable As String
 
         Dim strFields As String
         Dim accName As String
@@ -1858,12 +1858,10 @@ Module mdlOption
                         For Each _key_ As KeyValuePair(Of String, String) In dictSls
                             'имя листа Excel и таблица словаря
                             accName = "[" & _key_.Value & "$]"
-                            ' codeLesn holds the target table name here, which is also the sheet
-                            ' name.
-                            codeLesn = _key_.Value & ""
+                            nameTable = _key_.Value & ""
                             strFields = GetColumns(_key_.Key)
                             '-1-очищаем таблицу словаря
-                            cmd.CommandText = "DELETE * FROM " & codeLesn
+                            cmd.CommandText = "DELETE * FROM " & nameTable
                             cmd.ExecuteNonQuery()
                             'данные заполняем
                             Dim cmd_XL As New OleDbCommand("SELECT " & strFields & " FROM " & accName, connect_XL)
@@ -1881,9 +1879,9 @@ Module mdlOption
                                     ' NULL instead of ''.
                                     codes &= IIf(dt.Columns(i).ColumnName.ToString.Contains("Дата") And ssr(i).ToString = "", ", NULL", ",'" & ssr(i).ToString.Replace("'", "''") & "'")
                                 Next
-                                Dim m = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", codeLesn, strFields, codes.Substring(1))
+                                Dim m = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", nameTable, strFields, codes.Substring(1))
 
-                                cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", codeLesn, strFields, codes.Substring(1))
+                                cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", nameTable, strFields, codes.Substring(1))
                                 cmd.ExecuteNonQuery()
                             Next
                         Next
@@ -2065,7 +2063,7 @@ Module mdlOption
         If номерГЛР_безООПТ <> "16" Then Exit Sub
         'Таблица ГЛР_16_ прирезанная под 3 формы
 
-        Dim mydict As Dictionary(Of String, String) = New Dictionary(Of String, String) From {
+        Dim codePairs As Dictionary(Of String, String) = New Dictionary(Of String, String) From {
         {"10200", "10400"},
         {"10600", "10700"},
         {"10300", "10500"}}
@@ -2097,7 +2095,7 @@ Module mdlOption
                 cmd_Vid.CommandText = "DELETE * FROM Данные_16ГЛР WHERE ((Данные_16ГЛР.КодВидыМероприятий) IN ('11600','10200','10400','10600','10700','10300','10500'))"
                 cmd_Vid.ExecuteNonQuery()
 
-                For Each strDel As KeyValuePair(Of String, String) In mydict
+                For Each pair As KeyValuePair(Of String, String) In codePairs
 
 
                     ' For each pair, the two codes are added up per subject and district and
@@ -2105,7 +2103,7 @@ Module mdlOption
                     ' with 3 become one 10200 row with 5, and no 10400 row remains. An empty
                     ' figure counts as 0, as the data screen shows it.
                     sql = "SELECT D16.КодСубъектаРФ, D16.КодЛесничества, Sum(IIf(D16.ОбъёмУстан Is Null,0,D16.ОбъёмУстан)) AS [Sum-ОбъёмУстан], Sum(IIf(D16.ОбъёмВыполнение Is Null,0,D16.ОбъёмВыполнение)) AS [Sum-ОбъёмВыполнение], Sum(IIf(D16.ОбъёмВыполнениеЛица Is Null,0,D16.ОбъёмВыполнениеЛица)) AS [Sum-ОбъёмВыполнениеЛица] FROM Данные_16ГЛР2 AS D16 " &
-                            "WHERE (((D16.КодВидыМероприятий)='" & strDel.Key & "' Or (D16.КодВидыМероприятий)='" & strDel.Value & "')) " &
+                            "WHERE (((D16.КодВидыМероприятий)='" & pair.Key & "' Or (D16.КодВидыМероприятий)='" & pair.Value & "')) " &
                             "GROUP BY D16.КодСубъектаРФ, D16.КодЛесничества;"
 
 
@@ -2126,7 +2124,7 @@ Module mdlOption
                             Replace(tableReader.GetValue(4), ",", "."),
                             tableReader.GetValue(0),
                             tableReader.GetValue(1),
-                            strDel.Key
+                            pair.Key
                             )
 
                         cmd_Vid.ExecuteNonQuery()
