@@ -58,7 +58,7 @@ Public Class frmMain
             If номерГЛР.Contains("ООПТ") = False Then listTables.Add("Данные_14ГЛР_Плюс")
 
             ' The Control button is enabled only for form 9.
-            If номерГЛР_безООПТ = 9 Then btn_Контроль.Enabled = True Else btn_Контроль.Enabled = False
+            If номерГЛР_безООПТ = "9" Then btn_Контроль.Enabled = True Else btn_Контроль.Enabled = False
 
         Catch ex As MyException
             MsgBox(ex.Message, vbExclamation, "Error")
@@ -145,7 +145,7 @@ Public Class frmMain
 
         Try
             '########################################
-            If MsgBox("Выбранная дата отчёта: " + vbNewLine + cmbox_ПериодОтчета.Text.ToString + "." + vbNewLine + vbNewLine + _
+            If MsgBox("Выбранная дата отчёта: " + vbNewLine + cmbox_ПериодОтчета.Text + "." + vbNewLine + vbNewLine + _
                       "Если дата отчёта выбрана верно, нажмите ДА." + vbNewLine + _
                       "Для изменения даты отчёта нажмите НЕТ.", MsgBoxStyle.YesNo, "Период отчёта") = MsgBoxResult.No Then Exit Sub
             Cursor = Cursors.AppStarting
@@ -192,7 +192,7 @@ Public Class frmMain
 
         Try
             '########################################
-            If MsgBox("Выбранная дата отчёта: " + vbNewLine + cmbox_ПериодОтчета.Text.ToString + "." + vbNewLine + vbNewLine + _
+            If MsgBox("Выбранная дата отчёта: " + vbNewLine + cmbox_ПериодОтчета.Text + "." + vbNewLine + vbNewLine + _
                       "Если дата отчёта выбрана верно, нажмите ДА." + vbNewLine + _
                       "Для изменения даты отчёта нажмите НЕТ.", MsgBoxStyle.YesNo, "Период отчёта") = MsgBoxResult.No Then Exit Sub
 
@@ -215,7 +215,7 @@ Public Class frmMain
                 Exit Sub
             End If
 
-            СоздатьПересФайл(cmbox_СубъектРФ.Text.ToString, cmbox_Лесничество.Text.ToString, cmbox_ПериодОтчета.Text.ToString)
+            СоздатьПересФайл(cmbox_СубъектРФ.Text, cmbox_Лесничество.Text, cmbox_ПериодОтчета.Text)
             '########################################
         Catch ex As Exception
             MsgBox("Ошибка при создании транспортного файла!" & vbNewLine & ex.Message, vbExclamation, "Ошибка")

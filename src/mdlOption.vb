@@ -297,7 +297,7 @@ Module mdlOption
                         End If
                     Next
                     Dim strs As String = ""
-                    Dim columnNames As List(Of String) = (From col As DataColumn In dtData.Columns.Cast(Of Object).Select(Function(col) CType(col, DataColumn))
+                    Dim columnNames As List(Of String) = (From col As DataColumn In dtData.Columns
                                                  Select col.ColumnName).ToList
 
 
@@ -310,11 +310,10 @@ Module mdlOption
                             ' Every value goes in as quoted text with single quotes doubled, so
                             ' O'Neil becomes 'O''Neil'. An empty value in a column whose name
                             ' contains "Дата" becomes NULL instead of ''.
-                            strs += IIf(dtData.Columns(i).ColumnName.ToString.Contains("Дата") And rowData(i).ToString = "", ", NULL", ",'" & rowData(i).ToString.Replace("'", "''") & "'")
+                            strs += IIf(dtData.Columns(i).ColumnName.Contains("Дата") And rowData(i).ToString = "", ", NULL", ",'" & rowData(i).ToString.Replace("'", "''") & "'")
 
                         Next
 
-                        Dim str As String = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, strColumns, strs.Substring(1))
                         cmd.CommandText = String.Format("INSERT INTO Данные_{0}ГЛР ({1}) VALUES ({2})", номерГЛР_безООПТ, strColumns, strs.Substring(1))
                         cmd.ExecuteNonQuery()
                     Next
@@ -324,7 +323,7 @@ Module mdlOption
                 tran.Commit()
             Catch ex As Exception
                 tran.Rollback()
-                MsgBox("Ошибка при обновлении данных: " & vbCrLf & ex.Message.ToString, vbExclamation, "Ошибка")
+                MsgBox("Ошибка при обновлении данных: " & vbCrLf & ex.Message, vbExclamation, "Ошибка")
                 Return False
             End Try
 
@@ -598,7 +597,7 @@ Module mdlOption
             ' The name is built from form number, optional variant, version, subject, district and
             ' the period combo's current text. Quotes are stripped from the district name because
             ' Windows file names cannot contain them.
-            fileNameZip = "БД_" & номерГЛР_безООПТ & "_ГЛР_" & IIf(ООПТ_МО_Или_Нет = "", "", ООПТ_МО_Или_Нет & "_") & accVersionCur & "_" & nameSub & IIf(nameLes <> "(Все)", "_" & nameLes.Replace("""", ""), "") & "_" & frmMain.cmbox_ПериодОтчета.Text.ToString()
+            fileNameZip = "БД_" & номерГЛР_безООПТ & "_ГЛР_" & IIf(ООПТ_МО_Или_Нет = "", "", ООПТ_МО_Или_Нет & "_") & accVersionCur & "_" & nameSub & IIf(nameLes <> "(Все)", "_" & nameLes.Replace("""", ""), "") & "_" & frmMain.cmbox_ПериодОтчета.Text
 
             Dim filedirectory As String = Application.StartupPath & "\АрхивыДляПересылки\"
 
@@ -667,7 +666,7 @@ Module mdlOption
 
             'базы для импорта из папки Загрузка
             Dim listFiles As List(Of String) = (From file As String In Directory.EnumerateFiles(Application.StartupPath & "\Загрузка")
-                                          Select file).Where(Function(file) file.ToString.EndsWith(".mdb")).ToList
+                                          Select file).Where(Function(file) file.EndsWith(".mdb")).ToList
             ' Exit Sub still passes through Finally. Both counters are 0 there, so the text in
             ' errors is what gets shown.
             If listFiles.Count = 0 Then
@@ -1310,7 +1309,7 @@ Module mdlOption
                 Dim cmd As New OleDbCommand With {.Connection = connect}
                 ' ПериодОтчета keeps a single row: the old one is removed before the new date is
                 ' written.
-                cmd.CommandText = String.Format("DELETE FROM ПериодОтчета")
+                cmd.CommandText = "DELETE FROM ПериодОтчета"
                 cmd.ExecuteNonQuery()
 
                 ' Jet reads #…# date literals as month/day/year whatever the system locale, so
@@ -1332,7 +1331,7 @@ Module mdlOption
     ''' unknown form returns a single empty header.
     ''' </summary>
     Public Function nameColumns() As String()
-        If номерГЛР_безООПТ = 9 Then
+        If номерГЛР_безООПТ = "9" Then
             Return New String() {"КС", "КЛ", "Лесничество", "id",
                                      "Право пользования",
                                      "Заготовка древесины, га",
@@ -1790,7 +1789,7 @@ Module mdlOption
                     Try
                         cmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        MsgBox("Ошибка при создании копий БД: " & vbNewLine & ex.Message.ToString, vbExclamation, "Ошибка")
+                        MsgBox("Ошибка при создании копий БД: " & vbNewLine & ex.Message, vbExclamation, "Ошибка")
                     Finally
                     End Try
 
@@ -1858,7 +1857,7 @@ Module mdlOption
                         For Each _key_ As KeyValuePair(Of String, String) In dictSls
                             'имя листа Excel и таблица словаря
                             accName = "[" & _key_.Value & "$]"
-                            nameTable = _key_.Value & ""
+                            nameTable = _key_.Value
                             strFields = GetColumns(_key_.Key)
                             '-1-очищаем таблицу словаря
                             cmd.CommandText = "DELETE * FROM " & nameTable
@@ -1877,9 +1876,8 @@ Module mdlOption
                                     ' Values go in as quoted text with single quotes doubled. An
                                     ' empty value in a column whose name contains "Дата" becomes
                                     ' NULL instead of ''.
-                                    codes &= IIf(dt.Columns(i).ColumnName.ToString.Contains("Дата") And ssr(i).ToString = "", ", NULL", ",'" & ssr(i).ToString.Replace("'", "''") & "'")
+                                    codes &= IIf(dt.Columns(i).ColumnName.Contains("Дата") And ssr(i).ToString = "", ", NULL", ",'" & ssr(i).ToString.Replace("'", "''") & "'")
                                 Next
-                                Dim m = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", nameTable, strFields, codes.Substring(1))
 
                                 cmd.CommandText = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", nameTable, strFields, codes.Substring(1))
                                 cmd.ExecuteNonQuery()
