@@ -2366,13 +2366,7 @@ Module mdlOption
         ' Folder index 0 to 2. An index out of range returns the exception message, and a missing
         ' folder returns a text. "" means the folder was opened.
         Try
-            Dim listFolder As New List(Of String) From {
-                "АрхивыДляПересылки",
-                "Загрузка",
-                "Выходные_документы"
-            }
-
-            Dim strDir As String = Application.StartupPath & "\" & listFolder(numFolder)
+            Dim strDir As String = Application.StartupPath & "\" & nameFolders(numFolder)
             If Directory.Exists(strDir) Then
                 Process.Start(strDir)
             Else
