@@ -264,7 +264,7 @@ Public Class frmMain
 #End Region
 
 
-#Region "Кнопки переделать"
+#Region "Импорт и рабочие папки"
     Private Sub btn_Импорт_Click(sender As Object, e As EventArgs)
     End Sub
 

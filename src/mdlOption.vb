@@ -1801,7 +1801,7 @@ Module mdlOption
     End Sub
 #End Region
 
-#Region "Обновить Словари -16ГЛР таблица сумма2 Кривая!!!!"
+#Region "Обновить Словари"
     ''' <summary>
     '''  Обновить Словари -
     ''' </summary>
