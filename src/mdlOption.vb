@@ -891,14 +891,14 @@ Module mdlOption
                                ByRef cdLes As String, ByRef version_Imp As String) As String
 
         Try
-            Dim listTbl_6 As New List(Of String) From {
+            Dim listTbl As New List(Of String) From {
                 "Вход",
                 "Версия",
                 "Данные_" & номерГЛР_безООПТ & "ГЛР"}
 
             ' Counts down once per required table found. Schema table names are unique, so 0 means
             ' all three are present.
-            Dim k As Integer = listTbl_6.Count
+            Dim k As Integer = listTbl.Count
             Dim cnt As Integer
 
             Using connect As New OleDbConnection(String.Format(strConnBD, nameBD))
@@ -908,9 +908,9 @@ Module mdlOption
                 'циклом перебирается вся кол-во таблиц из бд
                 For i As Integer = 0 To Tables.Rows.Count - 1
                     'циклом перебирается вся кол-во таблиц из БД ГЛР-9
-                    For j = 0 To listTbl_6.Count - 1
+                    For j = 0 To listTbl.Count - 1
                         'если находим таблицу, уменьшаем счетчик на 1
-                        If Tables.Rows(i)("TABLE_NAME").ToString = listTbl_6(j) Then
+                        If Tables.Rows(i)("TABLE_NAME").ToString = listTbl(j) Then
                             k -= 1
                         End If
 
