@@ -335,13 +335,8 @@ Public Class frmMain
                                              "Словарь_Лесничеств AS SL ON (D_15.КодСубъектаРФ = SL.КодСубъектаРФ) AND (D_15.КодЛесничества = SL.КодЛесничества)) " + _
                                              "ON SP.КодВидыМероприятий = D_15.КодВидыМероприятий WHERE ((([ОбъёмВыполнение]-[ОбъёмВыполнениеЛица])<0) AND ((SP.[Доступ])<>0)) ORDER BY SL.НаименованиеЛесничества, D_15.КодВидыМероприятий;", conn)
             Dim dr As OleDb.OleDbDataReader = cm.ExecuteReader()
-            If IO.File.Exists(fileErrors) Then
-                ' Ends only the Notepad windows that show the log, which is rewritten below.
-                Dim np_NotePads() As Process = Process.GetProcessesByName("notepad")
-                For Each lp_NotePad As Process In np_NotePads
-                    If lp_NotePad.MainWindowTitle.Contains(IO.Path.GetFileNameWithoutExtension(fileErrors)) Then lp_NotePad.Kill()
-                Next
-            End If
+            ' Ends only the Notepad windows that show the log, which is rewritten below.
+            If IO.File.Exists(fileErrors) Then closeNotepadTXT(fileErrors)
 
             ' "-".PadLeft(30) is 29 spaces followed by one dash, a 30-character separator line.
             WriterTXT(fileErrors, "-".PadLeft(30), False)
@@ -391,12 +386,7 @@ Public Class frmMain
                                              "WHERE (((Данные_9ГЛР.ДревесинаГа)=0) AND ((Данные_9ГЛР.Древесина)<>0)) OR (((Данные_9ГЛР.ДревесинаГа)<>0) AND " + _
                                              "((Данные_9ГЛР.Древесина)=0)) order by Словарь_Лесничеств.НаименованиеЛесничества, Данные_9ГЛР.КодВидПраваПользования ;", conn)
             Dim dr As OleDb.OleDbDataReader = cm.ExecuteReader()
-            If IO.File.Exists(fileErrors) Then
-                Dim np_NotePads() As Process = Process.GetProcessesByName("notepad")
-                For Each lp_NotePad As Process In np_NotePads
-                    If lp_NotePad.MainWindowTitle.Contains(IO.Path.GetFileNameWithoutExtension(fileErrors)) Then lp_NotePad.Kill()
-                Next
-            End If
+            If IO.File.Exists(fileErrors) Then closeNotepadTXT(fileErrors)
 
             WriterTXT(fileErrors, "-".PadLeft(30), False)
             isDirty = False
@@ -429,12 +419,7 @@ Public Class frmMain
                                              "(Данные_17ГЛР.КодЛесничества = Словарь_Лесничеств.КодЛесничества) AND (Данные_17ГЛР.КодСубъектаРФ = Словарь_Лесничеств.КодСубъектаРФ) " + _
                                              "WHERE (((Данные_17ГЛР.ВсегоОП)<[Данные_17ГЛР].[АрендаОП])) ORDER BY Словарь_Лесничеств.НаименованиеЛесничества, Данные_17ГЛР.КодТипаДороги;", conn)
             Dim dr As OleDb.OleDbDataReader = cm.ExecuteReader()
-            If IO.File.Exists(fileErrors) Then
-                Dim np_NotePads() As Process = Process.GetProcessesByName("notepad")
-                For Each lp_NotePad As Process In np_NotePads
-                    If lp_NotePad.MainWindowTitle.Contains(IO.Path.GetFileNameWithoutExtension(fileErrors)) Then lp_NotePad.Kill()
-                Next
-            End If
+            If IO.File.Exists(fileErrors) Then closeNotepadTXT(fileErrors)
 
             WriterTXT(fileErrors, "-".PadLeft(30), False)
             isDirty = False

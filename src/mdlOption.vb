@@ -1695,14 +1695,17 @@ Module mdlOption
 
     End Sub
 
+    ''' <summary>Ends the Notepad windows that show nameFile, and only those.</summary>
+    Sub closeNotepadTXT(nameFile As String)
+        For Each p As Process In Process.GetProcessesByName("notepad")
+            If p.MainWindowTitle.Contains(Path.GetFileNameWithoutExtension(nameFile)) Then p.Kill()
+        Next
+    End Sub
+
     Public Function deleteFileTXT(nameFile As String) As Boolean
         Try
             If File.Exists(nameFile) Then
-                Dim processes As Process()
-                processes = Process.GetProcessesByName("notepad")
-                For Each p As Process In processes
-                    If p.MainWindowTitle.Contains(Path.GetFileNameWithoutExtension(nameFile)) Then p.Kill()
-                Next
+                closeNotepadTXT(nameFile)
                 File.Delete(nameFile)
             End If
             Return True
